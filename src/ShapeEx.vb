@@ -329,6 +329,40 @@ Public Class ShapeEx
         Me.Draw_Border3D(g)
         If Me.__DrawText Then Me.Draw_Text(g)
     End Sub
+    ''' <summary>
+    ''' Sets the point sets of the shape and of its shadow from the current size. The shape takes
+    ''' the whole control, its right and bottom edges one pixel in; with DrawShadow it is
+    ''' ShadowWidth smaller, and the shadow, of the same size, lies ShadowWidth further toward
+    ''' ShadowPostion.
+    ''' </summary>
+    Private Sub CreateRegion()
+        Dim Offset As Integer = 0
+        If Me.__DrawShadow Then Offset = Me.__ShadowOptions.ShadowWidth
+        Dim Position As Shadowpositions = Me.__ShadowOptions.ShadowPostion
+        Dim Right As Boolean = (Position = Shadowpositions.TopRight Or Position = Shadowpositions.BottomRight)
+        Dim Bottom As Boolean = (Position = Shadowpositions.BottomLeft Or Position = Shadowpositions.BottomRight)
+        Me.__Rect = New Rectangle(If(Right, 0, Offset), If(Bottom, 0, Offset), Me.Width - 1 - Offset, Me.Height - 1 - Offset)
+        Me.__ShadowRect = New Rectangle(If(Right, Offset, 0), If(Bottom, Offset, 0), Me.__Rect.Width, Me.__Rect.Height)
+        Me.Rect_Points = Me.__Rect
+        Me.Rect_Shadow_Points = Me.__ShadowRect
+        SetPoints(Me.__Rect, Me.Tri_Points, Me.Hex_Points)
+        SetPoints(Me.__ShadowRect, Me.Tri_Shadow_Points, Me.Hex_Shadow_Points)
+    End Sub
+    ''' <summary>
+    ''' Triangle: apex in the middle of the top edge, base along the bottom edge. Hexagon: a quarter
+    ''' of the width in from each side at the top and bottom, points at the middle of each side.
+    ''' </summary>
+    Private Shared Sub SetPoints(ByVal R As Rectangle, ByVal Tri() As Point, ByVal Hex() As Point)
+        Tri(0) = New Point(R.Left + R.Width \ 2, R.Top)
+        Tri(1) = New Point(R.Right, R.Bottom)
+        Tri(2) = New Point(R.Left, R.Bottom)
+        Hex(0) = New Point(R.Left + R.Width \ 4, R.Top)
+        Hex(1) = New Point(R.Left + 3 * R.Width \ 4, R.Top)
+        Hex(2) = New Point(R.Right, R.Top + R.Height \ 2)
+        Hex(3) = New Point(R.Left + 3 * R.Width \ 4, R.Bottom)
+        Hex(4) = New Point(R.Left + R.Width \ 4, R.Bottom)
+        Hex(5) = New Point(R.Left, R.Top + R.Height \ 2)
+    End Sub
     Private Sub Draw_Border(ByRef g As Graphics)
         Dim _BorderBrush As LinearGradientBrush
         Dim _BorderPen As Pen
