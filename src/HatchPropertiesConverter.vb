@@ -96,7 +96,7 @@ Friend Class HatchPropertiesConverter
                     culture = System.Globalization.CultureInfo.CurrentCulture
                 End If
 
-                Dim sarValue(3) As String
+                Dim sarValue(2) As String
                 sarValue(0) = System.Drawing.ColorTranslator.ToHtml(props.PenColor)
                 sarValue(1) = System.Drawing.ColorTranslator.ToHtml(props.BackColor)
                 ' CStr of an enum yields its number, e.g. "0" for Horizontal, which is the form

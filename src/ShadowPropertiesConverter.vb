@@ -89,7 +89,7 @@ Friend Class ShadowPropertiesConverter
                     culture = System.Globalization.CultureInfo.CurrentCulture
                 End If
 
-                Dim sarValue(3) As String
+                Dim sarValue(2) As String
                 sarValue(0) = System.Drawing.ColorTranslator.ToHtml(props.ShadowColor)
                 ' Position and width are written as numbers, e.g. "2,5", matching how ConvertFrom
                 ' parses them.

@@ -152,7 +152,7 @@ Public Class ShapeEx
 
     ''' <summary>
     ''' Assigning a WithEvents field moves the Handles subscriptions to the new object. The
-    ''' assignment itself does not repaint; only later changes on the new object do.
+    ''' assignment repaints, like every setter, and so do later changes on the new object.
     ''' </summary>
     <Browsable(True), _
     Category("Values"), _
@@ -164,6 +164,7 @@ Public Class ShapeEx
         End Get
         Set(ByVal Value As BorderProperties)
             Me.__BorderOptions = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -177,6 +178,7 @@ Public Class ShapeEx
         End Get
         Set(ByVal Value As TextProperties)
             Me.__TextOptions = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -190,6 +192,7 @@ Public Class ShapeEx
         End Get
         Set(ByVal Value As GradiantProperties)
             Me.__GradiantOptions = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -218,6 +221,7 @@ Public Class ShapeEx
         End Get
         Set(ByVal Value As ShadowProperties)
             Me.__ShadowOptions = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -231,6 +235,7 @@ Public Class ShapeEx
         End Get
         Set(ByVal Value As HatchProperties)
             Me.__HatchOptions = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -306,11 +311,12 @@ Public Class ShapeEx
         End With
     End Sub
     ''' <summary>
-    ''' Designer serialisation hook: FillColor is written to designer code only when it is not
-    ''' black. Comparing ARGB values makes Color.Black and an unnamed opaque black count as equal.
+    ''' Designer serialisation hook: FillColor is written to designer code only when it differs
+    ''' from its default, SystemColors.Control (LoadDefaults). Comparing ARGB values makes a named
+    ''' colour and an unnamed one of the same value count as equal.
     ''' </summary>
     Function ShouldSerializeFillColor() As Boolean
-        Return (Me.__FillColor.ToArgb <> Color.Black.ToArgb)
+        Return (Me.__FillColor.ToArgb <> SystemColors.Control.ToArgb)
     End Function
     ''' <summary>
     ''' The call order is the z-order. CreateRegion runs first so the point sets match the current
@@ -416,33 +422,32 @@ Public Class ShapeEx
             Dim StringX, StringY As Integer
             g.SmoothingMode = Me.SmoothMode
             ' Centred X uses the measured text width, e.g. Width 200 and text 50 wide gives (200 -
-            ' 50) / 2 = 75. Bottom rows subtract the control's FontHeight, not TextFont's height.
-            ' Middle rows put the text's top edge at half the height. Right-aligned X goes
-            ' negative when the text is wider than the control.
+            ' 50) / 2 = 75. Bottom and middle rows use the measured text height. Right-aligned X
+            ' goes negative when the text is wider than the control.
             Select Case Me.__TextOptions.TextAlignment
                 Case ContentAlignment.BottomCenter
                     StringX = CInt((Me.Width - _StringSize.Width) / 2)
-                    StringY = Me.Height - Me.FontHeight
+                    StringY = CInt(Me.Height - _StringSize.Height)
                 Case ContentAlignment.BottomLeft
                     StringX = 5
-                    StringY = Me.Height - Me.FontHeight
+                    StringY = CInt(Me.Height - _StringSize.Height)
                 Case ContentAlignment.BottomRight
                     StringX = CInt((Me.Width - _StringSize.Width))
-                    StringY = Me.Height - Me.FontHeight
+                    StringY = CInt(Me.Height - _StringSize.Height)
                 Case ContentAlignment.MiddleCenter
                     StringX = CInt((Me.Width - _StringSize.Width) / 2)
-                    StringY = CInt(Me.Height / 2)
+                    StringY = CInt((Me.Height - _StringSize.Height) / 2)
                 Case ContentAlignment.MiddleLeft
                     StringX = 5
-                    StringY = CInt(Me.Height / 2)
+                    StringY = CInt((Me.Height - _StringSize.Height) / 2)
                 Case ContentAlignment.MiddleRight
                     StringX = (Me.Width - _StringSize.Width)
-                    StringY = CInt(Me.Height / 2)
+                    StringY = CInt((Me.Height - _StringSize.Height) / 2)
                 Case ContentAlignment.TopCenter
                     StringX = CInt((Me.Width - _StringSize.Width) / 2)
                     StringY = 5
                 Case ContentAlignment.TopLeft
-                    StringX = 0
+                    StringX = 5
                     StringY = 5
                 Case ContentAlignment.TopRight
                     StringX = (Me.Width - _StringSize.Width)
@@ -458,7 +463,7 @@ Public Class ShapeEx
     Private Sub Draw_Fill(ByRef g As Graphics)
         Dim _FillBrush As SolidBrush
         Try
-            _FillBrush = New SolidBrush(Me.FillColor)
+            _FillBrush = New SolidBrush(Color.FromArgb(Me.AlphaBlend, Me.FillColor))
             Select Case Me.__Shape
                 Case Shapes.Circle : g.FillEllipse(_FillBrush, Me.Rect_Points)
                 Case Shapes.Rectangle : g.FillRectangle(_FillBrush, Me.Rect_Points)

@@ -31,7 +31,8 @@ Public Class TextPropertiesConverter
 
     ''' <summary>
     ''' Parses "text,font,color,alignment". The text is the first part as is, so it must not contain
-    ''' a comma. Failures are rethrown as ArgumentException with the input.
+    ''' a comma; the font is all between it and the last two parts, as the font's own text holds
+    ''' commas. Failures are rethrown as ArgumentException with the input.
     ''' </summary>
     Public Overloads Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, _
                     ByVal culture As Globalization.CultureInfo, ByVal value As Object) As Object
@@ -52,6 +53,8 @@ Public Class TextPropertiesConverter
 
                     'Parse string into souce array
                     Dim arvalue() As String = s.Split(","c)
+                    If arvalue.Length > 4 Then arvalue = New String() {arvalue(0), _
+                        String.Join(",", arvalue, 1, arvalue.Length - 3), arvalue(arvalue.Length - 2), arvalue(arvalue.Length - 1)}
                     Dim _Text As String = arvalue(0)
                     Dim _TextFont As Font
                     Dim _TextColor As Color
@@ -60,8 +63,8 @@ Public Class TextPropertiesConverter
                     'get the text font
                     If IsNothing(arvalue(1)) OrElse arvalue(1) = "" Then
 
-                        ' An empty font part leaves TextFont as Nothing.
-                        _TextFont = Nothing
+                        ' An empty font part gives the Windows Forms default font.
+                        _TextFont = Control.DefaultFont
 
                     Else
 
@@ -87,9 +90,8 @@ Public Class TextPropertiesConverter
                     'get the text alignment
                     If IsNothing(arvalue(3)) OrElse arvalue(3) = "" Then
 
-                        ' This is 0, not the TopCenter default declared on TextProperties. Named
-                        ' ContentAlignment values start at TopLeft = 1.
-                        _TextAlignment = CType(0, ContentAlignment)
+                        ' The TopCenter default declared on TextProperties.
+                        _TextAlignment = ContentAlignment.TopCenter
 
                     Else
 

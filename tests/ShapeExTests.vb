@@ -59,4 +59,76 @@ Public Class ShapeExTests
             Next
         Next
     End Sub
+
+    ''' <summary>
+    ''' The bounds of the pixels whose colour is near Blue.
+    ''' </summary>
+    Private Shared Function BlueBounds(ByVal Picture As Bitmap) As Rectangle
+        Dim Left As Integer = Picture.Width, Top As Integer = Picture.Height, Right As Integer = -1, Bottom As Integer = -1
+        For X As Integer = 0 To Picture.Width - 1
+            For Y As Integer = 0 To Picture.Height - 1
+                Dim Pixel As Color = Picture.GetPixel(X, Y)
+                If Pixel.B > 150 AndAlso Pixel.R < 100 AndAlso Pixel.G < 100 Then
+                    Left = Math.Min(Left, X) : Right = Math.Max(Right, X)
+                    Top = Math.Min(Top, Y) : Bottom = Math.Max(Bottom, Y)
+                End If
+            Next
+        Next
+        Return Rectangle.FromLTRB(Left, Top, Right, Bottom)
+    End Function
+
+    <Test> Public Sub TextStandsInsideTheControlAtEachAlignment()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Control.Size = New Size(200, 120)
+        Control.FillColor = Color.White
+        Control.DrawText = True
+        Control.TextOptions = New TextProperties("Hi", New Font("DejaVu Sans", 20), Color.Blue, ContentAlignment.TopLeft)
+        Dim LeftColumn As Integer = -1
+        For Each Alignment As ContentAlignment In [Enum].GetValues(GetType(ContentAlignment))
+            Control.TextOptions.TextAlignment = Alignment
+            Dim Text As Rectangle = BlueBounds(Render(Control))
+            Dim Name As String = Alignment.ToString()
+            Assert.That(Text.Left >= 4 AndAlso Text.Top >= 4 AndAlso Text.Bottom <= 116, Name & " " & Text.ToString())
+            If Name.StartsWith("Top") Then Assert.That(Text.Top < 20, Name)
+            If Name.StartsWith("Middle") Then Assert.That(Math.Abs(Text.Top + Text.Bottom - 120) <= 12, Name & " " & Text.ToString())
+            If Name.StartsWith("Bottom") Then Assert.That(Text.Bottom > 100, Name)
+            If Name.EndsWith("Left") AndAlso LeftColumn < 0 Then LeftColumn = Text.Left
+            If Name.EndsWith("Left") Then Assert.AreEqual(LeftColumn, Text.Left, Name)
+            If Name.EndsWith("Center") Then Assert.That(Math.Abs(Text.Left + Text.Right - 200) <= 6, Name & " " & Text.ToString())
+            If Name.EndsWith("Right") Then Assert.That(Text.Right > 180, Name)
+        Next
+    End Sub
+
+    <Test> Public Sub TheFillIsPaintedAtTheAlphaBlendOpacity()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Control.AlphaBlend = 100
+        Dim Pixel As Color = Render(Control).GetPixel(50, 40)
+        Assert.AreEqual(100, Pixel.A, 2)
+        Assert.AreEqual(255, Pixel.R, 2)
+    End Sub
+
+    <Test> Public Sub EverySetterRepaints()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Dim Repaints As Integer = 0
+        AddHandler Control.Invalidated, Sub() Repaints += 1
+        Control.CreateControl()
+        Dim Setters() As Action = {
+            Sub() Control.Shape = Shapes.Circle, Sub() Control.FillColor = Color.Green, Sub() Control.AlphaBlend = 10,
+            Sub() Control.SmoothMode = Drawing2D.SmoothingMode.AntiAlias, Sub() Control.DrawShadow = True,
+            Sub() Control.DrawGradiant = True, Sub() Control.DrawTexture = True, Sub() Control.DrawHatch = True,
+            Sub() Control.DrawText = True, Sub() Control.BackgroundTexture = New Bitmap(4, 4),
+            Sub() Control.ShadowOptions = New ShadowProperties(Color.Blue, Shadowpositions.TopLeft, 3),
+            Sub() Control.GradiantOptions = New GradiantProperties(Color.Red, Color.Blue, Drawing2D.LinearGradientMode.Vertical),
+            Sub() Control.HatchOptions = New HatchProperties(Color.Red, Color.Blue, Drawing2D.HatchStyle.Cross),
+            Sub() Control.TextOptions = New TextProperties("Hi", Control.Font, Color.Blue, ContentAlignment.MiddleCenter),
+            Sub() Control.BorderOptions = New BorderProperties(3, Color.Blue, False, Drawing2D.DashStyle.Dash, Border3DStyle.Flat, Color.Empty, Color.Empty, Drawing2D.LinearGradientMode.Horizontal),
+            Sub() Control.ShadowOptions.ShadowWidth = 8, Sub() Control.GradiantOptions.EndColor = Color.Green,
+            Sub() Control.HatchOptions.PenColor = Color.Green, Sub() Control.TextOptions.Text = "Ho",
+            Sub() Control.BorderOptions.BorderWidth = 5}
+        For I As Integer = 0 To Setters.Length - 1
+            Dim Before As Integer = Repaints
+            Setters(I)()
+            Assert.Greater(Repaints, Before, "setter " & I)
+        Next
+    End Sub
 End Class
