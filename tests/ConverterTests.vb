@@ -38,6 +38,21 @@ Public Class ConverterTests
         Dim Text As TextProperties = CType(TypeDescriptor.GetConverter(GetType(TextProperties)).ConvertFromString("Hi,,Red,"), TextProperties)
         Assert.AreEqual(ContentAlignment.TopCenter, Text.TextAlignment)
         Assert.AreEqual(Control.DefaultFont, Text.TextFont)
+        Dim Hatch As HatchProperties = CType(TypeDescriptor.GetConverter(GetType(HatchProperties)).ConvertFromString(",,"), HatchProperties)
+        Assert.AreEqual(Describe(New HatchProperties(Color.Black, Color.Transparent, Drawing2D.HatchStyle.Horizontal)), Describe(Hatch))
+    End Sub
+
+    <Test> Public Sub UnreadableTextGivesAnErrorAndNoObject()
+        Dim Unreadable As New Dictionary(Of String, Type) From {
+            {"Red,Blue", GetType(GradiantProperties)}, {"Red,Blue,Sideways", GetType(GradiantProperties)},
+            {"Red,nocolour,Vertical", GetType(GradiantProperties)},
+            {"Red,Yellow", GetType(HatchProperties)}, {"Red,Yellow,x", GetType(HatchProperties)},
+            {"Red,2", GetType(ShadowProperties)}, {"Red,2,99999", GetType(ShadowProperties)}, {"nocolour,2,6", GetType(ShadowProperties)},
+            {"Hi,Red,2", GetType(TextProperties)}, {"Hi,DejaVu Sans, 12pt,Red,x", GetType(TextProperties)}}
+        For Each Pair As KeyValuePair(Of String, Type) In Unreadable
+            Dim Converter As TypeConverter = TypeDescriptor.GetConverter(Pair.Value)
+            Assert.Catch(Of Exception)(Sub() Converter.ConvertFromString(Pair.Key), Pair.Value.Name & " " & Pair.Key)
+        Next
     End Sub
 
     <Test> Public Sub EachDesignerDescriptorRebuildsAnEqualObject()

@@ -131,4 +131,153 @@ Public Class ShapeExTests
             Assert.Greater(Repaints, Before, "setter " & I)
         Next
     End Sub
+
+    ''' <summary>
+    ''' Runs Change and closes the message box that it shows, returning the box's message: a
+    ''' MsgBox is modal, so a timer ticking inside its loop reads and closes it.
+    ''' </summary>
+    Private Shared Function ShownMessage(ByVal Change As Action) As String
+        Dim Message As String = Nothing
+        Dim Closer As New Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Box As Form In Application.OpenForms
+                                        For Each Field As Reflection.FieldInfo In Box.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                            Dim Value As Object = Field.GetValue(Box)
+                                            If TypeOf Value Is String AndAlso CStr(Value).StartsWith("Selected shape") Then Message = CStr(Value)
+                                        Next
+                                        Box.Close()
+                                        Exit For
+                                    Next
+                                End Sub
+        Closer.Start()
+        Change()
+        Closer.Dispose()
+        Return Message
+    End Function
+
+    <Test> Public Sub ARefusedShapeShowsItsMessageAndKeepsThePreviousShape()
+        Dim Control As ShapeEx = NewShape(Shapes.Circle)
+        For Each Kind As Shapes In {Shapes.Octagon, Shapes.RoundedRectangle, Shapes.Pentagon}
+            Dim Message As String = ShownMessage(Sub() Control.Shape = Kind)
+            Assert.AreEqual("Selected shape " & CInt(Kind) & " is not implemented in this version", Message)
+            Assert.AreEqual(Shapes.Circle, Control.Shape)
+        Next
+    End Sub
+
+    <Test> Public Sub TheGradientRunsFromStartToEndColorInItsStyle()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Control.DrawGradiant = True
+        Control.GradiantOptions = New GradiantProperties(Color.Red, Color.Blue, Drawing2D.LinearGradientMode.Vertical)
+        Dim Picture As Bitmap = Render(Control)
+        Dim Top As Color = Picture.GetPixel(50, 4), Bottom As Color = Picture.GetPixel(50, 75)
+        Assert.That(Top.R > 200 AndAlso Top.B < 55 AndAlso Bottom.B > 200 AndAlso Bottom.R < 55, Top.ToString() & " " & Bottom.ToString())
+        Assert.AreEqual(Argb(Picture, 10, 40), Argb(Picture, 90, 40))
+    End Sub
+
+    <Test> Public Sub TheTextureIsTiledInsideTheShapeOnlyWithABitmap()
+        Dim Control As ShapeEx = NewShape(Shapes.Circle)
+        Control.DrawTexture = True
+        Assert.AreEqual(Color.Red.ToArgb(), Argb(Render(Control), 50, 40))
+        Dim Tile As New Bitmap(4, 4)
+        For X As Integer = 0 To 3
+            For Y As Integer = 0 To 3
+                Tile.SetPixel(X, Y, If(X < 2, Color.Green, Color.Yellow))
+            Next
+        Next
+        Control.BackgroundTexture = Tile
+        Dim Picture As Bitmap = Render(Control)
+        Assert.AreEqual(Color.Yellow.ToArgb(), Argb(Picture, 50, 40))
+        Assert.AreEqual(Color.Green.ToArgb(), Argb(Picture, 52, 40))
+        Assert.AreEqual(0, Picture.GetPixel(2, 2).A)
+    End Sub
+
+    <Test> Public Sub TheHatchUsesItsColorsAndStyle()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Control.DrawHatch = True
+        Control.HatchOptions = New HatchProperties(Color.Blue, Color.Yellow, Drawing2D.HatchStyle.Vertical)
+        Dim Picture As Bitmap = Render(Control)
+        ' Vertical lines in the pen colour, a few pixels apart, over the back colour.
+        Dim Lines As Integer = 0
+        For X As Integer = 10 To 89
+            Assert.AreEqual(Argb(Picture, X, 40), Argb(Picture, X, 41), "column " & X)
+            If Argb(Picture, X, 40) = Color.Blue.ToArgb() Then Lines += 1 Else Assert.AreEqual(Color.Yellow.ToArgb(), Argb(Picture, X, 40))
+        Next
+        Assert.That(Lines > 0 AndAlso Lines < 40, "lines " & Lines)
+    End Sub
+
+    <Test> Public Sub TheBorderTakesItsColorOrGradientWidthDashAnd3DStyle()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Control.BorderOptions = New BorderProperties(6, Color.Blue, False, Drawing2D.DashStyle.Solid, Border3DStyle.Flat, Color.Green, Color.Yellow, Drawing2D.LinearGradientMode.Horizontal)
+        Dim Picture As Bitmap = Render(Control)
+        Assert.AreEqual(Color.Blue.ToArgb(), Argb(Picture, 2, 40))
+        Assert.AreEqual(Color.Red.ToArgb(), Argb(Picture, 8, 40))
+        For X As Integer = 0 To 99
+            Assert.AreEqual(Color.Blue.ToArgb(), Argb(Picture, X, 2), "solid at " & X)
+        Next
+
+        Control.BorderOptions.BorderDashStyle = Drawing2D.DashStyle.Dash
+        Picture = Render(Control)
+        Dim Gaps As Integer = 0
+        For X As Integer = 10 To 89
+            If Argb(Picture, X, 2) = Color.Red.ToArgb() Then Gaps += 1
+        Next
+        Assert.That(Gaps > 10 AndAlso Gaps < 70, "gaps " & Gaps)
+
+        Control.BorderOptions.BorderDashStyle = Drawing2D.DashStyle.Solid
+        Control.BorderOptions.BorderGradiant = True
+        Picture = Render(Control)
+        Dim Left As Color = Picture.GetPixel(2, 40), Right As Color = Picture.GetPixel(97, 40)
+        Assert.That(Left.G > 100 AndAlso Left.R < 50 AndAlso Right.R > 200 AndAlso Right.G > 200, Left.ToString() & " " & Right.ToString())
+
+        Control.BorderOptions.BorderStyle = Border3DStyle.Raised
+        Assert.AreNotEqual(Argb(Picture, 0, 40), Argb(Render(Control), 0, 40))
+    End Sub
+
+    <Test> Public Sub TheOutlineAndHatchFollowTheSmoothingMode()
+        Dim Control As ShapeEx = NewShape(Shapes.Circle)
+        Control.FillColor = Color.Empty
+        For Each Layer As String In {"outline", "hatch"}
+            If Layer = "hatch" Then
+                Control.DrawHatch = True
+                Control.HatchOptions = New HatchProperties(Color.Blue, Color.Yellow, Drawing2D.HatchStyle.Cross)
+                Control.BorderOptions.BorderColor = Color.Transparent
+            End If
+            For Each Mode As Drawing2D.SmoothingMode In {Drawing2D.SmoothingMode.None, Drawing2D.SmoothingMode.AntiAlias}
+                Control.SmoothMode = Mode
+                Dim Picture As Bitmap = Render(Control), Blended As Integer = 0
+                For X As Integer = 0 To 99
+                    For Y As Integer = 0 To 79
+                        If Picture.GetPixel(X, Y).A > 0 AndAlso Picture.GetPixel(X, Y).A < 255 Then Blended += 1
+                    Next
+                Next
+                Assert.AreEqual(Mode = Drawing2D.SmoothingMode.AntiAlias, Blended > 0, Layer & " " & Mode.ToString())
+            Next
+        Next
+    End Sub
+
+    <Test> Public Sub LoadDefaultsResetsFillShapeOpacityAndLayers()
+        Dim Control As ShapeEx = NewShape(Shapes.Circle)
+        Control.AlphaBlend = 10
+        Control.DrawShadow = True : Control.DrawGradiant = True : Control.DrawTexture = True : Control.DrawHatch = True
+        Control.LoadDefaults()
+        Assert.AreEqual(SystemColors.Control, Control.FillColor)
+        Assert.AreEqual(Shapes.Rectangle, Control.Shape)
+        Assert.AreEqual(255, Control.AlphaBlend)
+        Assert.IsFalse(Control.DrawShadow Or Control.DrawGradiant Or Control.DrawTexture Or Control.DrawHatch)
+    End Sub
+
+    <Test> Public Sub AnOptionsChangeRepaintsOnlyWhileItsLayerIsOnAndABorderChangeAlways()
+        Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
+        Dim Repaints As Integer = 0
+        AddHandler Control.Invalidated, Sub() Repaints += 1
+        Control.CreateControl()
+        Repaints = 0
+        Control.ShadowOptions.ShadowWidth = 8
+        Control.GradiantOptions.EndColor = Color.Green
+        Control.HatchOptions.PenColor = Color.Green
+        Control.TextOptions.Text = "Ho"
+        Assert.AreEqual(0, Repaints)
+        Control.BorderOptions.BorderWidth = 5
+        Assert.AreEqual(1, Repaints)
+    End Sub
 End Class
