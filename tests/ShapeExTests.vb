@@ -107,11 +107,21 @@ Public Class ShapeExTests
         Assert.AreEqual(255, Pixel.R, 2)
     End Sub
 
+    ''' <summary>
+    ''' How often Change makes the shown control invalidate itself.
+    ''' </summary>
+    Private Shared Function Repaints(ByVal Control As ShapeEx, ByVal Change As Action) As Integer
+        Dim Count As Integer = 0
+        Dim Counter As InvalidateEventHandler = Sub() Count += 1
+        Control.CreateControl()
+        AddHandler Control.Invalidated, Counter
+        Change()
+        RemoveHandler Control.Invalidated, Counter
+        Return Count
+    End Function
+
     <Test> Public Sub EverySetterRepaints()
         Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
-        Dim Repaints As Integer = 0
-        AddHandler Control.Invalidated, Sub() Repaints += 1
-        Control.CreateControl()
         Dim Setters() As Action = {
             Sub() Control.Shape = Shapes.Circle, Sub() Control.FillColor = Color.Green, Sub() Control.AlphaBlend = 10,
             Sub() Control.SmoothMode = Drawing2D.SmoothingMode.AntiAlias, Sub() Control.DrawShadow = True,
@@ -126,9 +136,7 @@ Public Class ShapeExTests
             Sub() Control.HatchOptions.PenColor = Color.Green, Sub() Control.TextOptions.Text = "Ho",
             Sub() Control.BorderOptions.BorderWidth = 5}
         For I As Integer = 0 To Setters.Length - 1
-            Dim Before As Integer = Repaints
-            Setters(I)()
-            Assert.Greater(Repaints, Before, "setter " & I)
+            Assert.Greater(Repaints(Control, Setters(I)), 0, "setter " & I)
         Next
     End Sub
 
@@ -268,16 +276,12 @@ Public Class ShapeExTests
 
     <Test> Public Sub AnOptionsChangeRepaintsOnlyWhileItsLayerIsOnAndABorderChangeAlways()
         Dim Control As ShapeEx = NewShape(Shapes.Rectangle)
-        Dim Repaints As Integer = 0
-        AddHandler Control.Invalidated, Sub() Repaints += 1
-        Control.CreateControl()
-        Repaints = 0
-        Control.ShadowOptions.ShadowWidth = 8
-        Control.GradiantOptions.EndColor = Color.Green
-        Control.HatchOptions.PenColor = Color.Green
-        Control.TextOptions.Text = "Ho"
-        Assert.AreEqual(0, Repaints)
-        Control.BorderOptions.BorderWidth = 5
-        Assert.AreEqual(1, Repaints)
+        Assert.AreEqual(0, Repaints(Control, Sub()
+                                                 Control.ShadowOptions.ShadowWidth = 8
+                                                 Control.GradiantOptions.EndColor = Color.Green
+                                                 Control.HatchOptions.PenColor = Color.Green
+                                                 Control.TextOptions.Text = "Ho"
+                                             End Sub))
+        Assert.AreEqual(1, Repaints(Control, Sub() Control.BorderOptions.BorderWidth = 5))
     End Sub
 End Class
