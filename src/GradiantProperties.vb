@@ -44,7 +44,7 @@ Public Class GradiantProperties
     ''' <summary>
     ''' 0 is LinearGradientMode.Horizontal, the style the designer treats as default.
     ''' </summary>
-    <Browsable(True), NotifyParentProperty(True), DefaultValue(0), Description("Select the gradiant style")> _
+    <Browsable(True), NotifyParentProperty(True), DefaultValue(Drawing2D.LinearGradientMode.Horizontal), Description("Select the gradiant style")> _
     Public Property GradiantStyle() As Drawing2D.LinearGradientMode
         Get
             Return __GradiantStyle

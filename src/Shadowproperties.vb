@@ -19,7 +19,7 @@ Imports System.ComponentModel
     Event PropertyChanged()
 
     <Browsable(True), _
-    DefaultValue(5), _
+    DefaultValue(5S), _
     Description("Set the border width for shadow"), _
     NotifyParentProperty(True)> _
     Public Property ShadowWidth() As Short
@@ -47,7 +47,7 @@ Imports System.ComponentModel
 
     <Browsable(True), _
     Description("Select the shadow position"), _
-    DefaultValue(0), _
+    DefaultValue(Shadowpositions.TopLeft), _
     NotifyParentProperty(True)> _
     Public Property ShadowPostion() As Shadowpositions
         Get

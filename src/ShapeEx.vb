@@ -7,7 +7,7 @@ Imports System.Drawing.Drawing2D
 ''' </summary>
 <DefaultProperty("Shape"), _
     ToolboxItem(True), _
-    ToolboxBitmap(GetType(Bitmap), "ShapeEx.bmp")> _
+    ToolboxBitmap(GetType(ShapeEx), "ShapeEx.bmp")> _
 Public Class ShapeEx
     Private Event PorpertyChanged()
     ''' <summary>
@@ -277,7 +277,7 @@ Public Class ShapeEx
     <Browsable(True), _
     Category("Design"), _
     Description("Set the alpha blend for the shape"), _
-    DefaultValue(255)> _
+    DefaultValue(CByte(255))> _
     Public Property AlphaBlend() As Byte
         Get
             Return Me.__AlphaBlend
@@ -290,6 +290,7 @@ Public Class ShapeEx
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Me.ReDrawControl(e.Graphics)
+        MyBase.OnPaint(e)
     End Sub
     Private Sub BorderEx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
@@ -455,6 +456,7 @@ Public Class ShapeEx
             End Select
             g.DrawString(Me.__TextOptions.Text, Me.__TextOptions.TextFont, _
                     _TextBrush, StringX, StringY)
+            _TextBrush.Dispose()
         Catch ex As Exception
             Throw ex
         End Try
@@ -519,6 +521,7 @@ Public Class ShapeEx
                 Throw ex
             Finally
                 _TextureBrush.Dispose()
+                _TextureImage.Dispose()
             End Try
         End If
     End Sub

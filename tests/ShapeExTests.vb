@@ -197,6 +197,18 @@ Public Class ShapeExTests
         Assert.AreEqual(Color.Yellow.ToArgb(), Argb(Picture, 50, 40))
         Assert.AreEqual(Color.Green.ToArgb(), Argb(Picture, 52, 40))
         Assert.AreEqual(0, Picture.GetPixel(2, 2).A)
+
+        ' Each paint's copy of the bitmap is released: twenty paints of a 4 MB texture keep
+        ' nothing like twenty copies.
+        Control.BackgroundTexture = New Bitmap(1000, 1000)
+        Render(Control)
+        Dim Memory As Process = Process.GetCurrentProcess()
+        Dim Before As Long = Memory.PrivateMemorySize64
+        For Paint As Integer = 1 To 20
+            Control.DrawToBitmap(Picture, New Rectangle(0, 0, Control.Width, Control.Height))
+        Next
+        Memory.Refresh()
+        Assert.Less(Memory.PrivateMemorySize64 - Before, 40000000)
     End Sub
 
     <Test> Public Sub TheHatchUsesItsColorsAndStyle()
