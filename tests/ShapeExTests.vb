@@ -205,7 +205,7 @@ Public Class ShapeExTests
         Dim Memory As Process = Process.GetCurrentProcess()
         Dim Before As Long = Memory.PrivateMemorySize64
         For Paint As Integer = 1 To 20
-            Control.DrawToBitmap(Picture, New Rectangle(0, 0, Control.Width, Control.Height))
+            Render(Control)
         Next
         Memory.Refresh()
         Assert.Less(Memory.PrivateMemorySize64 - Before, 40000000)
