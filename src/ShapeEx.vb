@@ -292,7 +292,7 @@ Public Class ShapeEx
         Me.ReDrawControl(e.Graphics)
         MyBase.OnPaint(e)
     End Sub
-    Private Sub BorderEx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub ShapeEx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
     End Sub
     ''' <summary>
