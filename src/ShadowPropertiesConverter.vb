@@ -47,14 +47,12 @@ Friend Class ShadowPropertiesConverter
                     ' Unlike the hatch converter, there are no defaults here. All three parts are
                     ' required, and fewer throws.
                     Dim values() As String = s.Split(","c)
-                    Dim red As Drawing.Color = ColorTranslator.FromHtml(values(0))
+                    Dim shadowcolor As Drawing.Color = ColorTranslator.FromHtml(values(0))
                     ' Position is read as its numeric value. Width must fit a Short (-32768 to
                     ' 32767), or the conversion fails and is rethrown as ArgumentException.
-                    Dim postion As Shadowpositions = CType(values(1), Shadowpositions)
+                    Dim position As Shadowpositions = CType(values(1), Shadowpositions)
                     Dim width As Short = CType(values(2), Short)
-                    Dim props As New ShadowProperties(red, postion, width)
-
-                    Return props
+                    Return New ShadowProperties(shadowcolor, position, width)
                 Else
                     Return MyBase.ConvertFrom(context, culture, value)
                 End If
