@@ -51,11 +51,8 @@ Friend Class GradiantPropertiesConverter
 
             ' Mirrors ConvertFrom with HTML colors first, then the enum name, e.g.
             ' "Red,Blue,Horizontal".
-            Dim txt As String = _
-                String.Format("{0},{1},{2}", ColorTranslator.ToHtml(value.startcolor), _
+            Return String.Format("{0},{1},{2}", ColorTranslator.ToHtml(value.startcolor), _
                 ColorTranslator.ToHtml(value.endcolor), value.gradiantstyle)
-
-            Return txt
         End If
 
         Return MyBase.ConvertTo(context, culture, value, destinationType)
