@@ -13,7 +13,7 @@ Public Class TextProperties
     ''' </summary>
     Private __TextFont As Font
     Private __TextColor As Color
-    Private __TextALignment As ContentAlignment
+    Private __TextAlignment As ContentAlignment
 
     ''' <summary>
     ''' The designer omits Text when it is empty and TextAlignment when it is TopCenter. The
@@ -65,10 +65,10 @@ Public Class TextProperties
         Description("Set the text alignment")> _
     Public Property TextAlignment() As ContentAlignment
         Get
-            Return __TextALignment
+            Return __TextAlignment
         End Get
         Set(ByVal value As ContentAlignment)
-            __TextALignment = value
+            __TextAlignment = value
             RaiseEvent PropertyChanged()
         End Set
     End Property
@@ -84,7 +84,7 @@ Public Class TextProperties
 
             __TextColor = TextColor
 
-            __TextALignment = TextAlignment
+            __TextAlignment = TextAlignment
 
         Catch ex As Exception
             Throw New ArgumentException()
