@@ -202,13 +202,13 @@ Public Class ShapeExTests
         ' nothing like twenty copies.
         Control.BackgroundTexture = New Bitmap(1000, 1000)
         Render(Control)
-        Dim Memory As Process = Process.GetCurrentProcess()
-        Dim Before As Long = Memory.PrivateMemorySize64
+        Dim Current As Process = Process.GetCurrentProcess()
+        Dim Before As Long = Current.PrivateMemorySize64
         For Paint As Integer = 1 To 20
             Render(Control)
         Next
-        Memory.Refresh()
-        Assert.Less(Memory.PrivateMemorySize64 - Before, 40000000)
+        Current.Refresh()
+        Assert.Less(Current.PrivateMemorySize64 - Before, 40000000)
     End Sub
 
     <Test> Public Sub TheHatchUsesItsColorsAndStyle()
